@@ -1,0 +1,31 @@
+Namespace AppGlobal
+
+    ' The signed-in user's profile, read from that user's record in the data file.
+    Public Class ProfileCommon
+        Inherits System.Web.Profile.ProfileBase
+
+        Public ReadOnly Property CartID() As Integer
+            Get
+                Return UserValue("CartID")
+            End Get
+        End Property
+
+        Public ReadOnly Property PromotionID() As Integer
+            Get
+                Return UserValue("PromotionID")
+            End Get
+        End Property
+
+        Private Function UserValue(ByVal name As String) As Integer
+            Dim user As XElement = DataFile.Find("User", "LoginName", UserName)
+
+            If user Is Nothing Then
+                Return 0
+            End If
+
+            Return CInt(user.Attribute(name))
+        End Function
+
+    End Class
+
+End Namespace
