@@ -16,14 +16,19 @@ Namespace AppGlobal
             End Get
         End Property
 
-        Private Function UserValue(ByVal name As String) As Integer
-            Dim user As XElement = DataFile.Find("User", "LoginName", UserName)
+        Private _user As XElement
 
-            If user Is Nothing Then
+        ' The user's record is read once for each profile, that is once a request.
+        Private Function UserValue(ByVal name As String) As Integer
+            If _user Is Nothing Then
+                _user = DataFile.Find("User", "LoginName", UserName)
+            End If
+
+            If _user Is Nothing Then
                 Return 0
             End If
 
-            Return CInt(user.Attribute(name))
+            Return CInt(_user.Attribute(name))
         End Function
 
     End Class
