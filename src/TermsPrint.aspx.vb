@@ -168,7 +168,7 @@ Partial Class Obsalia_User_TermsPrint
     Protected Sub Obsalia_User_Step3_Error(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Error
         Dim objErr As Exception = Server.GetLastError()
 
-        Diagnostics.CurrentContext.PageName = "Obsalia/User/Step3.aspx"
+        Diagnostics.CurrentContext.PageName = "TermsPrint.aspx"
         Diagnostics.CurrentContext.SendErrorEmail(objErr)
 
     End Sub

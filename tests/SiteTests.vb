@@ -79,7 +79,7 @@ Public Class SiteTests
 
         Assert.Equal(HttpStatusCode.InternalServerError, response.StatusCode)
         Dim mail As String = Site.MailLogText().Substring(mailsBefore)
-        Assert.Contains("Subject: Error on Obsalia/User/Step3.aspx", mail)
+        Assert.Contains("Subject: Error on TermsPrint.aspx", mail)
         Assert.Contains("System.NullReferenceException", mail)
         Assert.Matches("Trace:'\s+b'\S+ \w+\.LoadPageData", mail)
     End Sub
