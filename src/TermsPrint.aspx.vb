@@ -166,10 +166,8 @@ Partial Class Obsalia_User_TermsPrint
 #Region "Page Events"
 
     Protected Sub Obsalia_User_Step3_Error(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Error
-        Dim objErr As Exception = Server.GetLastError()
-
         Diagnostics.CurrentContext.PageName = "TermsPrint.aspx"
-        Diagnostics.CurrentContext.SendErrorEmail(objErr)
+        Diagnostics.CurrentContext.SendErrorEmail(Server.GetLastError())
 
     End Sub
 
@@ -195,13 +193,13 @@ Partial Class Obsalia_User_TermsPrint
             ' Zero and negative profile values both become 0, which the getters below treat as
             ' unset.
             If Not Profile.CartID <= 0 Then
-                CartID = Integer.Parse(CStr(Profile.CartID))
+                CartID = Profile.CartID
             Else
                 CartID = 0
             End If
 
             If Not Profile.PromotionID <= 0 Then
-                PromotionID = Integer.Parse(CStr(Profile.PromotionID))
+                PromotionID = Profile.PromotionID
             Else
                 PromotionID = 0
             End If
@@ -216,10 +214,7 @@ Partial Class Obsalia_User_TermsPrint
     End Sub
 
     Protected Function ValidatePageData() As Boolean
-        Dim blnReturn As Boolean = True
-
-
-        Return blnReturn
+        Return True
     End Function
 
     Protected Sub LoadPageData()
@@ -228,7 +223,7 @@ Partial Class Obsalia_User_TermsPrint
 
         Dim loginUser As New MinoLix.Web.BusinessObjects.UserLogin
 
-        loginUser.LoginName = CStr(User.Identity.Name)
+        loginUser.LoginName = User.Identity.Name
         loginUser.LoginStatus = MinoLix.Web.BusinessObjects.UserLogin.Status.ProgramLogin
 
         membershipPresenter.GetExistingUserInformation(loginUser)
