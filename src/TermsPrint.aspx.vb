@@ -165,20 +165,20 @@ Partial Class Obsalia_User_TermsPrint
 
 #Region "Page Events"
 
-    Protected Sub Obsalia_User_Step3_Error(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Error
+    Protected Sub Obsalia_User_TermsPrint_Error(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Error
         Diagnostics.CurrentContext.PageName = "TermsPrint.aspx"
         Diagnostics.CurrentContext.SendErrorEmail(Server.GetLastError())
 
     End Sub
 
-    Protected Sub Obsalia_User_Step3_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
+    Protected Sub Obsalia_User_TermsPrint_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
         ' The presenters are created in Init so they exist before Load uses them.
         membershipPresenter = New MinoLix.Web.Presenters.MembershipPresenter(Me)
         step3Presenter = New MinoLix.Web.Presenters.Step3Presenter(Me)
     End Sub
 
 
-    Protected Sub Obsalia_User_Step3_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Protected Sub Obsalia_User_TermsPrint_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' The site name is URL-decoded after it is read from appSettings. The title text is
         ' appended with no separator.
         Page.Title = Server.UrlDecode(ConfigurationManager.AppSettings("WebSiteName")) + "Terms and Conditions"
